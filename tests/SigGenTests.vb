@@ -31,6 +31,72 @@ Public Class SigGenTests
     End Sub
 
     <Fact>
+    Public Sub StartUpShowsNewsRefreshesTheDataTableAndListsTemplates()
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "version.txt", "1.0.2news")
+        WritePage("http://www.siggen-home.example/runchecks/2142siggen_1.0.2news.txt", "news:Hello from home")
+        File.WriteAllText(folder & "data_table.txt", "old,x,y")
+        MakeTemplate(folder & "src/", "description:x", folder, "Listed")
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder)
+        Assert.Equal("Hello from home", form.news.Text)
+        Assert.Equal("Version 1.0.2news", form.program_version.Text)
+        Dim table As String() = File.ReadAllLines(folder & "data_table.txt")
+        Assert.Contains("player_name,lblPlayerName>,</span>", table)
+        Assert.DoesNotContain("old,x,y", table)
+        Assert.Contains("Ground Based Tank,tank_gbt", File.ReadAllLines(folder & "conversion_table.txt"))
+        Assert.Equal({"Listed"}, form.template.Items.Cast(Of String)())
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartUpClosesWhenTheHomeSiteIsSilentOrDisablesIt()
+        For Each answer As String In {Nothing, "disabled:Switched off"}
+            Dim folder As String = NewProgramFolder()
+            Dim version As String = "1.0.2-" & Guid.NewGuid().ToString("N")
+            File.WriteAllText(folder & "version.txt", version)
+            If answer IsNot Nothing Then WritePage("http://www.siggen-home.example/runchecks/2142siggen_" & version & ".txt", answer)
+            Using boxes As New MessageBoxes
+                Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+                Try
+                    form.Show()
+                Catch ex As NullReferenceException
+                    'Mono's Form fails on a form that its Load closed
+                End Try
+                Assert.Equal(If(answer Is Nothing, "2142 Sig Generator - Validation Failed", "2142 Sig Generator - Application Disabled"), boxes.Captions.Single())
+                Assert.True(form.IsDisposed)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub StartUpMigratesATwelveFieldSettingsFile()
+        Dim folder As String = Application.StartupPath & "/"
+        File.WriteAllText(folder & "settings.txt", "Player1,,Sample,mysig,N,ftp.example,21,me,,Active,sigs,.png" & vbLf)
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder)
+        Dim values As String() = File.ReadAllText(folder & "settings.txt").Trim().Split(","c)
+        Assert.Equal(14, values.Length)
+        Assert.Equal("Y", values(12))
+        Assert.Matches("^[0-9]{8}$", values(13))
+        Assert.Equal(values(13), form.unique_index)
+        Assert.Equal("Player1", form.pid.Text)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ContactSubmitSendsCategoryMessageAndAnonymousAddress()
+        Using boxes As New MessageBoxes
+            Dim contact As New _2142SigGen.Contact
+            contact.Show()
+            contact.contact_type.Text = "Bug"
+            contact.message.Text = "It & works"
+            contact.submit_comment.PerformClick()
+            Assert.True(boxes.WaitFor("Feedback Sent"))
+            Assert.True(contact.IsDisposed)
+        End Using
+        Assert.Contains(File.ReadAllLines(WebLog), Function(l) l.Contains("/2142sg/contact.php?cat=Bug&msg=It+%26+works&from=Anon "))
+    End Sub
+
+    <Fact>
     Public Sub PickingATemplateUnpacksItAndShowsItsDetails()
         Dim folder As String = NewProgramFolder()
         MakeTemplate(folder & "src/", "description:A test template" & vbLf & "author:Tester" & vbLf & "homepage:www.siggen-home.example/t" & vbLf, folder, "Picked")
