@@ -69,6 +69,7 @@ Public Class MessageBoxes
     Implements IDisposable
 
     Public ReadOnly Captions As New List(Of String)
+    Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
     Private ReadOnly answered As New HashSet(Of Form)
     Private running As Boolean = True
@@ -85,7 +86,9 @@ Public Class MessageBoxes
             Try
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                     If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso answered.Add(f) Then
+                        Dim text As Object = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
                         SyncLock Captions
+                            Messages.Add(CStr(text))
                             Captions.Add(f.Text)
                         End SyncLock
                         Dim box As Form = f

@@ -1838,12 +1838,12 @@ LPF:
 
             If actual_values(11) = "" Or actual_values(11) = ".png" Then
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
-                bmp.Save(application_path & "tmp\" & ftp_filename, System.Drawing.Imaging.ImageFormat.Png)
+                bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Png)
             Else
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
                 Dim quantizer As New OctreeQuantizer(255, 8)
                 Dim quantized_bmp As Bitmap = quantizer.Quantize(bmp)
-                quantized_bmp.Save(application_path & "tmp\" & ftp_filename, System.Drawing.Imaging.ImageFormat.Gif)
+                quantized_bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Gif)
             End If
 
             Dim client As FTPClient = Nothing

@@ -1,0 +1,201 @@
+Imports System.Drawing.Imaging
+
+' Generate Sig, FTP Sig and Developer Mode through Form1, against the stand-ins; then the rules of
+' the layout lines that Generate rests on.
+Public Class GenerateTests
+
+    Private Shared ReadOnly Images As New Dictionary(Of String, Color) From {
+        {"images/awards/MEDAL200_on.png", Color.Red}, {"images/awards/MEDAL201_off.png", Color.Lime},
+        {"images/awards/BADGE100_3.png", Color.Blue}, {"images/awards/BADGE101_1.png", Color.Yellow},
+        {"images/awards/BADGE102_off.png", Color.Cyan}, {"images/ranks/rank_5.png", Color.Magenta},
+        {"images/avatars/soldier_eu.png", Color.Orange}, {"images/flags/us.png", Color.Purple},
+        {"images/maps/minsk_outskirts.png", Color.Brown}, {"images/vehicles/tank_gbt.png", Color.Pink},
+        {"images/weapons/baur_ar.png", Color.Olive}}
+
+    Private Const SampleLayout As String =
+        "description:Generate test" & vbLf &
+        "url:http://battlefield.ea.com/battlefield/bf2142/PlayerExtra.aspx?PID=player_pid" & vbLf &
+        "text:{player_name} of {clan},Arial,10,bold,White,aa,5,2" & vbLf &
+        "award:MEDAL200,5,30,16,16" & vbLf & "ranki:45,30,16,16" & vbLf & "avatar:65,30,16,16,n" & vbLf &
+        "flag:85,30,16,16" & vbLf & "map:105,30,16,16" & vbLf & "vehicle:125,30,16,16" & vbLf &
+        "weapon:145,30,16,16,n" & vbLf & "image:logo.png,165,30,16,16" & vbLf &
+        "progress:200,30,100,8,Lime,Arial,7,regular,White,aa,10,100" & vbLf &
+        "time:bar,200,70,100,6,Red,Blue,Yellow,Magenta,100" & vbLf &
+        "time:pie,320,20,60,60,Red,Blue,Yellow,Magenta,100" & vbLf
+
+    'A program folder with award, rank and other images, and the sample template in templates\
+    Private Shared Function SampleProgram(ByVal layout As String) As String
+        Dim folder As String = NewProgramFolder()
+        For Each image In Images
+            MakeImage(folder & image.Key, image.Value)
+        Next
+        MakeImage(folder & "src/logo.png", Color.White)
+        File.WriteAllText(folder & "src/Variables.txt", "clan,lblClan>,</span>" & vbLf)
+        MakeTemplate(folder & "src/", layout, folder)
+        WritePage("http://battlefield.ea.com/battlefield/bf2142/PlayerExtra.aspx", "<span id=""lblClan"">TestClan</span>")
+        Return folder
+    End Function
+
+    Private Shared Function Generate(ByVal form As _2142SigGen.Form1, ByVal player As String) As Bitmap
+        form.pid.Text = player
+        form.generate_sig.PerformClick()
+        form.UtilityThread.Join()
+        Return CType(form.sig_display.Image, Bitmap)
+    End Function
+
+    Private Shared Function Pick(ByVal folder As String) As _2142SigGen.Form1
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder)
+        form.template.SelectedIndex = form.template.Items.IndexOf("Sample")
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub GenerateDrawsTheFetchedStatsOntoTheBackground()
+        Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
+        Dim sig As Bitmap = Generate(form, "SamplePlayer")
+        Assert.Equal("81234567", form.last_working_pid)
+        Assert.Contains("TestClan", form.retrieved_player_stats)
+        Dim expected As Color() = {Color.Red, Color.Magenta, Color.Orange, Color.Purple, Color.Brown, Color.Pink, Color.Olive, Color.White}
+        For i As Integer = 0 To expected.Length - 1
+            Assert.Equal(expected(i).ToArgb(), sig.GetPixel(13 + (If(i = 0, 0, 20 + i * 20)), 38).ToArgb())
+        Next
+        Dim text As Integer = Enumerable.Range(5, 150).Count(Function(x) Not SameColour(sig.GetPixel(x, 10), Background))
+        Assert.True(text > 10, "the name line is drawn")
+        'progress: 400 of 520 points, rank 5 starts at 330
+        Assert.Equal(Color.Lime.ToArgb(), sig.GetPixel(235, 33).ToArgb())
+        Assert.True(SameColour(sig.GetPixel(240, 33), Background))
+        'time bar: lone wolf 1200 of 3210 minutes, squad member 1560
+        Assert.Equal(Color.Red.ToArgb(), sig.GetPixel(236, 70).ToArgb())
+        Assert.Equal(Color.Blue.ToArgb(), sig.GetPixel(238, 70).ToArgb())
+        Assert.Equal(Color.Yellow.ToArgb(), sig.GetPixel(290, 70).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), sig.GetPixel(365, 35).ToArgb())
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GenerateByPidReadsWinsLossesAndTimes()
+        Dim pages As String = "http://battlefield.ea.com/battlefield/bf2142/{0}.aspx?Lang=us&PID=81230001&SrchName=&Profiles="
+        WritePage(String.Format(pages, "PlayerSummary"), "<span id=""MainContent_OverviewContent1_lblWLRatio"">40 / 60 (0.67)</span></td>")
+        WritePage(String.Format(pages, "Awards"), "")
+        WritePage(String.Format(pages, "PlayerDetails"), "<span id=""lblTimeTotal"">3 07:15:00</span>")
+        Dim form As _2142SigGen.Form1 = Pick(SampleProgram("description:x" & vbLf & "text:x,Arial,8,regular,White,aa,5,5"))
+        Generate(form, "81230001")
+        Assert.Equal("81230001", form.last_working_pid)
+        For Each value As String In {"<2142sg_special_wins>40<", "<2142sg_special_losses>60<", "<2142sg_special_wlratio>.67<", "<2142sg_special_days_played>3<", "<2142sg_special_hours_played>7<"}
+            Assert.Contains(value, form.retrieved_player_stats)
+        Next
+        Assert.Equal("4755", form.ParseTime(">3:07:15:00"))
+        Assert.Equal("1", form.ParseTime(">0:00:00:00"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GenerateRefusesAnEmptyOrUnknownPlayer()
+        Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
+        Using boxes As New MessageBoxes
+            form.pid.Text = ""
+            form.generate_sig.PerformClick()
+            Generate(form, "NoSuchPlayer")
+            Assert.Equal({"Invalid Name / PID", "Player Not Found"}, boxes.Captions)
+        End Using
+        Assert.Equal("", form.last_working_pid)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FtpSigUploadsAPalettedGifAndAPng()
+        Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
+        Generate(form, "SamplePlayer")
+        Dim sigs As String = FtpRoot & "upload/sigs/"
+        Directory.CreateDirectory(sigs)
+        Dim password As String = New _2142SigGen.Options().ObfuscateString("sigpass")
+        For Each upload As String() In {New String() {"Passive", ".gif", "Y"}, New String() {"Active", ".png", "W"}}
+            Dim name As String = "sig" & Guid.NewGuid().ToString("N")
+            File.WriteAllText(form.application_path & "settings.txt", String.Join(",", {"", "", "Sample", name, "N", "localhost", "21", "siggen", password, upload(0), "sigs", upload(1), upload(2), "12345678"}))
+            Using boxes As New MessageBoxes
+                boxes.Answer = DialogResult.No
+                form.ftp_sig.PerformClick()
+                form.UtilityThread.Join()
+                Assert.Equal(If(upload(2) = "W", {"File " & name & ".png Upload Complete"}, {}), boxes.Captions)
+            End Using
+            Using sig As Image = Image.FromFile(sigs & name & upload(1))
+                Assert.Equal(If(upload(1) = ".gif", ImageFormat.Gif, ImageFormat.Png).Guid, sig.RawFormat.Guid)
+                Assert.Equal(If(upload(1) = ".gif", PixelFormat.Format8bppIndexed, PixelFormat.Format32bppArgb), sig.PixelFormat)
+                Assert.Equal(New Size(400, 100), sig.Size)
+            End Using
+        Next
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DeveloperModeReadsTheDevFolderAndReportsBadLines()
+        Dim folder As String = SampleProgram(SampleLayout)
+        MakeTemplate(folder & "dev/", "description:Dev template" & vbLf & "text:broken" & vbLf & "award:MEDAL200,5,30,16,16" & vbLf)
+        Dim form As _2142SigGen.Form1 = Pick(folder)
+        Using boxes As New MessageBoxes
+            boxes.Answer = DialogResult.Yes
+            form.MenuItem9.PerformClick()
+            Assert.True(form.developer_mode)
+            Assert.Equal("Dev template", form.template_description.Text)
+            Dim sig As Bitmap = Generate(form, "SamplePlayer")
+            Assert.Equal(Color.Red.ToArgb(), sig.GetPixel(13, 38).ToArgb())
+            Assert.Equal("Template Error", boxes.Captions.Last())
+            Assert.StartsWith("A template error occurred at line 2", boxes.Messages.Last())
+        End Using
+        form.MenuItem9.PerformClick()
+        Assert.False(form.developer_mode)
+        Assert.Equal("Generate test", form.template_description.Text)
+        form.Close()
+    End Sub
+
+    'Draws a layout onto a plain background with GenerateSig, as Generate does after fetching
+    Private Shared Function Draw(ByVal form As _2142SigGen.Form1, ByVal layout As String, ByVal stats As String) As Bitmap
+        File.WriteAllText(form.temp_path & "Layout.txt", layout)
+        form.working_image = New Bitmap(400, 100)
+        Graphics.FromImage(form.working_image).Clear(Background)
+        form.GenerateSig(stats)
+        Return form.working_image
+    End Function
+
+    Private Shared Function TextColumns(ByVal sig As Bitmap) As Integer()
+        Return Enumerable.Range(0, sig.Width).Where(Function(x) Enumerable.Range(0, sig.Height).Any(Function(y) Not SameColour(sig.GetPixel(x, y), Background))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TextLinesFillVariablesAndAlign()
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "data_table.txt", "nick,<n>,</n>" & vbLf & "player_name,<p>,</p>" & vbLf)
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        form.prefix.Text = "[TC]"
+        Dim stats As String = "<n>Bob</n><p>Ann</p>"
+        Dim style As String = ",Arial,10,regular,White,sb,200,40"
+        Dim sameAs = Sub(layout As String, literal As String)
+                         Dim a As Integer() = TextColumns(Draw(form, layout, stats))
+                         Assert.NotEmpty(a)
+                         Assert.Equal(TextColumns(Draw(form, literal, stats)), a)
+                     End Sub
+        sameAs("text:Hi {nick}!" & style & ",r", "text:Hi Bob!" & style & ",r")
+        sameAs("text:{player_name}" & style, "text:[TC]Ann" & style)
+        sameAs("text:{unknown}" & style & ",c", "text:xxx" & style & ",c")
+        Dim right As Integer() = TextColumns(Draw(form, "text:Hi {nick}!" & style & ",r", stats))
+        Dim left As Integer() = TextColumns(Draw(form, "text:Hi {nick}!" & style & ",l", stats))
+        Dim centre As Integer() = TextColumns(Draw(form, "text:Hi {nick}!" & style & ",c", stats))
+        Assert.InRange(right.Max(), 190, 200)
+        Assert.InRange(left.Min(), 200, 205)
+        Assert.True(centre.Min() < 200 And centre.Max() > 200)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AwardsPickOnOffAndTheHighestBadgeLevel()
+        Dim folder As String = SampleProgram(SampleLayout)
+        File.WriteAllText(folder & "data_table.txt", "")
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        Dim layout As String = String.Join(vbLf, {"MEDAL200", "MEDAL201", "BADGE100", "BADGE101", "BADGE102"}.Select(Function(a, i) "award:" & a & "," & (i * 20) & ",0,16,16"))
+        Dim sig As Bitmap = Draw(form, layout, "MEDAL200_on.gif MEDAL201_off.gif BADGE100_1_selected.gif BADGE100_3_selected.gif BADGE101_1_selected.gif")
+        Dim expected As Color() = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.Cyan}
+        Assert.Equal(expected.Select(Function(c) c.ToArgb()), Enumerable.Range(0, 5).Select(Function(i) sig.GetPixel(i * 20 + 8, 8).ToArgb()))
+        form.Close()
+    End Sub
+
+End Class
