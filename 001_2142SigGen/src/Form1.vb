@@ -1838,12 +1838,16 @@ LPF:
 
             If actual_values(11) = "" Or actual_values(11) = ".png" Then
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
-                bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Png)
+                Using fs As New IO.FileStream(application_path & "tmp\" & ftp_filename, IO.FileMode.Create)
+                    bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+                End Using
             Else
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
                 Dim quantizer As New OctreeQuantizer(255, 8)
                 Dim quantized_bmp As Bitmap = quantizer.Quantize(bmp)
-                quantized_bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Gif)
+                Using fs As New IO.FileStream(application_path & "tmp\" & ftp_filename, IO.FileMode.Create)
+                    quantized_bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Gif)
+                End Using
             End If
 
             Dim client As FTPClient = Nothing
