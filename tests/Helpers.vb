@@ -23,7 +23,7 @@ Public Module Helpers
     'Form1 of the main program, working in the given program folder
     Public Function NewSigGen(ByVal folder As String, Optional ByVal show As Boolean = True) As _2142SigGen.Form1
         Dim form As New _2142SigGen.Form1
-        form.application_path = folder.TrimEnd("/"c) & "\"
+        form.application_path = folder
         form.temp_path = form.application_path & "tmp\"
         If show Then form.Show()
         Return form

@@ -22,7 +22,7 @@ Public Class Form1
     End Sub
 
     Public UtilityThread As System.Threading.Thread
-    Public application_path As String = Application.StartupPath & "\"
+    Public application_path As String = Application.StartupPath & IO.Path.DirectorySeparatorChar
     Public temp_path As String = application_path & "tmp\"
     Public thread_running As Boolean = False
     Public retrieved_player_stats As String
@@ -1838,16 +1838,12 @@ LPF:
 
             If actual_values(11) = "" Or actual_values(11) = ".png" Then
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
-                Using fs As New IO.FileStream(application_path & "tmp\" & ftp_filename, IO.FileMode.Create)
-                    bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
-                End Using
+                bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Png)
             Else
                 Dim bmp As Bitmap = CType(sig_display.Image, Bitmap)
                 Dim quantizer As New OctreeQuantizer(255, 8)
                 Dim quantized_bmp As Bitmap = quantizer.Quantize(bmp)
-                Using fs As New IO.FileStream(application_path & "tmp\" & ftp_filename, IO.FileMode.Create)
-                    quantized_bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Gif)
-                End Using
+                quantized_bmp.Save(IO.Path.Combine(application_path, "tmp", ftp_filename), System.Drawing.Imaging.ImageFormat.Gif)
             End If
 
             Dim client As FTPClient = Nothing

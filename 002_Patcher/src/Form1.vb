@@ -31,7 +31,7 @@ Public Class Form1
 
 #End Region
 
-    Public application_path As String = Application.StartupPath & "\"
+    Public application_path As String = Application.StartupPath & IO.Path.DirectorySeparatorChar
     Public UtilityThread As System.Threading.Thread
     Public patch_filename As String = ""
     Public FileSize As Integer
