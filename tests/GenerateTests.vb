@@ -187,6 +187,19 @@ Public Class GenerateTests
     End Sub
 
     <Fact>
+    Public Sub ProgressTextIsCentredUnderTheBarInItsOwnFont()
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "data_table.txt", "player_progress_under,<u>,</u>" & vbLf & "rank_image,<r>,</r>" & vbLf)
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        Dim sig As Bitmap = Draw(form, "progress:100,10,200,8,Lime,Tahoma,14,regular,White,aa,15,100", "<r>rank05.png</r><u>400 of 520</u>")
+        Assert.Equal(Color.Lime.ToArgb(), sig.GetPixel(170, 12).ToArgb())
+        Assert.True(SameColour(sig.GetPixel(175, 12), Background))
+        Dim text As Integer() = Enumerable.Range(0, 400).Where(Function(x) Enumerable.Range(22, 60).Any(Function(y) Not SameColour(sig.GetPixel(x, y), Background))).ToArray()
+        Assert.InRange((text.Min() + text.Max()) / 2, 197, 203)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub AwardsPickOnOffAndTheHighestBadgeLevel()
         Dim folder As String = SampleProgram(SampleLayout)
         File.WriteAllText(folder & "data_table.txt", "")

@@ -769,7 +769,7 @@ Public Class Form1
                     Else
                         font_style = FontStyle.Regular
                     End If
-                    Dim fontObject As New System.Drawing.Font(temp_player_value, font_size, font_style)
+                    Dim fontObject As New System.Drawing.Font(temp_values(5), font_size, font_style)
                     Dim g As Graphics = Me.CreateGraphics()
                     Dim stringSize As Size = g.MeasureString(extracted_player_value, fontObject).ToSize()
                     Dim stringWidth As Integer = stringSize.Width
