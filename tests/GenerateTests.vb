@@ -157,15 +157,21 @@ Public Class GenerateTests
         Return form.working_image
     End Function
 
-    Private Shared Function TextColumns(ByVal sig As Bitmap) As Integer()
-        Return Enumerable.Range(0, sig.Width).Where(Function(x) Enumerable.Range(0, sig.Height).Any(Function(y) Not SameColour(sig.GetPixel(x, y), Background))).ToArray()
+    'A form that draws with the given data table and no template
+    Private Shared Function DrawingForm(ByVal dataTable As String) As _2142SigGen.Form1
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "data_table.txt", dataTable)
+        Return NewSigGen(folder, False)
+    End Function
+
+    'The columns that hold anything but background, in the rows from top on
+    Private Shared Function TextColumns(ByVal sig As Bitmap, Optional ByVal top As Integer = 0) As Integer()
+        Return Enumerable.Range(0, sig.Width).Where(Function(x) Enumerable.Range(top, sig.Height - top).Any(Function(y) Not SameColour(sig.GetPixel(x, y), Background))).ToArray()
     End Function
 
     <Fact>
     Public Sub TextLinesFillVariablesAndAlign()
-        Dim folder As String = NewProgramFolder()
-        File.WriteAllText(folder & "data_table.txt", "nick,<n>,</n>" & vbLf & "player_name,<p>,</p>" & vbLf)
-        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        Dim form As _2142SigGen.Form1 = DrawingForm("nick,<n>,</n>" & vbLf & "player_name,<p>,</p>" & vbLf)
         form.prefix.Text = "[TC]"
         Dim stats As String = "<n>Bob</n><p>Ann</p>"
         Dim style As String = ",Arial,10,regular,White,sb,200,40"
@@ -188,13 +194,11 @@ Public Class GenerateTests
 
     <Fact>
     Public Sub ProgressTextIsCentredUnderTheBarInItsOwnFont()
-        Dim folder As String = NewProgramFolder()
-        File.WriteAllText(folder & "data_table.txt", "player_progress_under,<u>,</u>" & vbLf & "rank_image,<r>,</r>" & vbLf)
-        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        Dim form As _2142SigGen.Form1 = DrawingForm("player_progress_under,<u>,</u>" & vbLf & "rank_image,<r>,</r>" & vbLf)
         Dim sig As Bitmap = Draw(form, "progress:100,10,200,8,Lime,Tahoma,14,regular,White,aa,15,100", "<r>rank05.png</r><u>400 of 520</u>")
         Assert.Equal(Color.Lime.ToArgb(), sig.GetPixel(170, 12).ToArgb())
         Assert.True(SameColour(sig.GetPixel(175, 12), Background))
-        Dim text As Integer() = Enumerable.Range(0, 400).Where(Function(x) Enumerable.Range(22, 60).Any(Function(y) Not SameColour(sig.GetPixel(x, y), Background))).ToArray()
+        Dim text As Integer() = TextColumns(sig, 22)
         Assert.InRange((text.Min() + text.Max()) / 2, 197, 203)
         form.Close()
     End Sub
