@@ -128,6 +128,33 @@ Public Class GenerateTests
     End Sub
 
     <Fact>
+    Public Sub SaveSigWritesAPngOrAPalettedGifUnderTheSettingsName()
+        Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
+        Generate(form, "SamplePlayer")
+        File.WriteAllText(form.application_path & "settings.txt", ",,Sample,mysig,N,,21,,,Active,,.gif,W,12345678")
+        For Each extension As String In {".png", ".gif"}
+            Dim target As String = form.application_path & "saved" & extension
+            Dim suggested As String = Nothing
+            Using boxes As New MessageBoxes
+                boxes.OnDialog = Sub(f)
+                                     Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text.StartsWith("mysig"))
+                                     suggested = name.Text
+                                     name.Text = target
+                                     f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                                 End Sub
+                form.save_sig.PerformClick()
+                Assert.Empty(boxes.Captions)
+            End Using
+            Assert.Equal("mysig", suggested)
+            Using sig As Image = Image.FromFile(target)
+                Assert.Equal(If(extension = ".gif", PixelFormat.Format8bppIndexed, PixelFormat.Format32bppArgb), sig.PixelFormat)
+                Assert.Equal(New Size(400, 100), sig.Size)
+            End Using
+        Next
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub DeveloperModeReadsTheDevFolderAndReportsBadLines()
         Dim folder As String = SampleProgram(SampleLayout)
         MakeTemplate(folder & "dev/", "description:Dev template" & vbLf & "text:broken" & vbLf & "award:MEDAL200,5,30,16,16" & vbLf)

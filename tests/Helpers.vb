@@ -58,6 +58,14 @@ Public Module Helpers
         IO.File.WriteAllText(file, content)
     End Sub
 
+    'Runs a command and returns what it printed
+    Public Function Run(ByVal command As String, ByVal arguments As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return output.Trim()
+    End Function
+
     Public Function SameColour(ByVal a As Color, ByVal b As Color) As Boolean
         Return a.ToArgb() = b.ToArgb()
     End Function
@@ -71,6 +79,8 @@ Public Class MessageBoxes
     Public ReadOnly Captions As New List(Of String)
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
+    'Called, on its own thread, for any other modal window that opens
+    Public OnDialog As Action(Of Form)
     Private ReadOnly answered As New HashSet(Of Form)
     Private running As Boolean = True
     Private ReadOnly watcher As Thread
@@ -93,6 +103,9 @@ Public Class MessageBoxes
                         End SyncLock
                         Dim box As Form = f
                         box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = Answer))
+                    ElseIf OnDialog IsNot Nothing AndAlso f.Modal AndAlso f.Visible AndAlso answered.Add(f) Then
+                        Dim dialog As Form = f
+                        dialog.BeginInvoke(New MethodInvoker(Sub() OnDialog(dialog)))
                     End If
                 Next
             Catch ex As InvalidOperationException

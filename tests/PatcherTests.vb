@@ -9,7 +9,7 @@ Public Class PatcherTests
     Private Shared Function NewPatcher(ByVal patch As String) As Patcher.Form1
         Dim folder As String = NewProgramFolder()
         File.WriteAllText(folder & "2142SigGen.exe", "#!/bin/sh" & vbLf & "echo ""started $*"" > """ & folder & "started.txt""" & vbLf)
-        Process.Start("chmod", "+x " & folder & "2142SigGen.exe").WaitForExit()
+        Run("chmod", "+x " & folder & "2142SigGen.exe")
         Dim form As New Patcher.Form1
         form.application_path = folder
         form.patch_filename = patch
@@ -39,6 +39,21 @@ Public Class PatcherTests
         zip.CreateZip(FtpRoot & "patches/" & name, source, False, "")
         Return name
     End Function
+
+    <Fact>
+    Public Sub StartedWithoutAPatchNameItSaysSoAndCloses()
+        Dim program As String = New Uri(GetType(Patcher.Form1).Assembly.CodeBase).LocalPath
+        Dim patcher As Process = Process.Start(New ProcessStartInfo("mono", """" & program & """") With {.UseShellExecute = False})
+        Dim window As String = ""
+        Dim until As Date = Date.Now.AddSeconds(30)
+        While window = "" And Date.Now < until
+            Thread.Sleep(200)
+            window = Run("xdotool", "search --name ""2142 Sig Generator - Patching Failed""")
+        End While
+        Assert.NotEqual("", window)
+        Run("xdotool", "windowfocus --sync " & window.Split(CChar(vbLf))(0) & " key Return")
+        Assert.True(patcher.WaitForExit(20000))
+    End Sub
 
     <Fact>
     Public Sub DownloadUnpacksThePatchRemovesItAndStartsTheMainProgram()

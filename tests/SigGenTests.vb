@@ -27,6 +27,18 @@ Public Class SigGenTests
         Assert.NotEqual("se,cr:et", values(8))
         Assert.Equal("se,cr:et", form.UnObfuscateString(values(8)))
         Assert.Equal({"mysig", "N", "localhost", "siggen", "Passive", ".gif", "Y"}, {values(3), values(4), values(5), values(7), values(9), values(11), values(12)})
+        Dim shown As String = Nothing
+        Using boxes As New MessageBoxes
+            boxes.OnDialog = Sub(f)
+                                 Dim again As _2142SigGen.Options = CType(f, _2142SigGen.Options)
+                                 shown = again.ftp_password.Text & " " & again.ftp_settings.Enabled
+                                 again.we_host.Checked = True
+                                 shown &= " " & again.ftp_settings.Enabled
+                                 again.cancel_settings.PerformClick()
+                             End Sub
+            form.MenuItem8.PerformClick()
+        End Using
+        Assert.Equal("se,cr:et True False", shown)
         form.Close()
     End Sub
 
@@ -94,6 +106,45 @@ Public Class SigGenTests
             Assert.True(contact.IsDisposed)
         End Using
         Assert.Contains(File.ReadAllLines(WebLog), Function(l) l.Contains("/2142sg/contact.php?cat=Bug&msg=It+%26+works&from=Anon "))
+    End Sub
+
+    <Fact>
+    Public Sub APatchAnswerStartsACopyOfThePatcherAndCloses()
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "version.txt", "1.0.2patch")
+        WritePage("http://www.siggen-home.example/runchecks/2142siggen_1.0.2patch.txt", "patch:Patch now?:p103.zip")
+        File.WriteAllText(folder & "Patcher.exe", "#!/bin/sh" & vbLf & "echo ""$*"" > """ & folder & "patcher.txt""" & vbLf)
+        Run("chmod", "+x " & folder & "Patcher.exe")
+        Using boxes As New MessageBoxes
+            boxes.Answer = DialogResult.Yes
+            Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+            Try
+                form.Show()
+            Catch ex As NullReferenceException
+                'Mono's Form fails on a form that its Load closed
+            End Try
+            Assert.Equal({"2142 Sig Generator - Patch Available"}, boxes.Captions)
+            Assert.True(form.IsDisposed)
+        End Using
+        Assert.True(File.Exists(folder & "Patcher_tmp.exe"))
+        Threading.Thread.Sleep(1000)
+        Assert.Equal("p103.zip", File.ReadAllText(folder & "patcher.txt").Trim())
+    End Sub
+
+    <Fact>
+    Public Sub AboutCloseFileExitAndTheBrowserLinks()
+        Dim about As New _2142SigGen.About
+        about.Show()
+        about.close_about.PerformClick()
+        Assert.True(about.IsDisposed)
+        Dim form As _2142SigGen.Form1 = NewSigGen(NewProgramFolder())
+        For Each link As MenuItem In {form.MenuItem6, form.MenuItem3, form.MenuItem4, form.MenuItem10, form.MenuItem11}
+            link.PerformClick()
+        Next
+        form.get_more.PerformClick()
+        Assert.False(form.IsDisposed)
+        form.MenuItem5.PerformClick()
+        Assert.True(form.IsDisposed)
     End Sub
 
     <Fact>

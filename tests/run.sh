@@ -9,4 +9,4 @@ export MONO_IOMAP=all SIGGEN_WWW=$scratch/www WEB_LOG=$scratch/web.log FTP_ROOT=
 trap 'pkill -f stubs/web.py; pkill -f stubs/ftp.py' EXIT
 bash stubs/start.sh "$SIGGEN_WWW"
 dotnet build -m:1 tests/Tests.vbproj
-xvfb-run -a dotnet test --no-build tests/Tests.vbproj "$@"
+xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" dotnet test --no-build tests/Tests.vbproj "$@"
