@@ -102,6 +102,16 @@ Public Class GenerateTests
         form.Close()
     End Sub
 
+    'A whole sig: a paletted GIF or a full-colour PNG, as its name says
+    Private Shared Sub AssertSig(ByVal file As String)
+        Dim gif As Boolean = file.EndsWith(".gif")
+        Using sig As Image = Image.FromFile(file)
+            Assert.Equal(If(gif, ImageFormat.Gif, ImageFormat.Png).Guid, sig.RawFormat.Guid)
+            Assert.Equal(If(gif, PixelFormat.Format8bppIndexed, PixelFormat.Format32bppArgb), sig.PixelFormat)
+            Assert.Equal(New Size(400, 100), sig.Size)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FtpSigUploadsAPalettedGifAndAPng()
         Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
@@ -118,11 +128,7 @@ Public Class GenerateTests
                 form.UtilityThread.Join()
                 Assert.Equal(If(upload(2) = "W", {"File " & name & ".png Upload Complete"}, {}), boxes.Captions)
             End Using
-            Using sig As Image = Image.FromFile(sigs & name & upload(1))
-                Assert.Equal(If(upload(1) = ".gif", ImageFormat.Gif, ImageFormat.Png).Guid, sig.RawFormat.Guid)
-                Assert.Equal(If(upload(1) = ".gif", PixelFormat.Format8bppIndexed, PixelFormat.Format32bppArgb), sig.PixelFormat)
-                Assert.Equal(New Size(400, 100), sig.Size)
-            End Using
+            AssertSig(sigs & name & upload(1))
         Next
         form.Close()
     End Sub
@@ -146,10 +152,7 @@ Public Class GenerateTests
                 Assert.Empty(boxes.Captions)
             End Using
             Assert.Equal("mysig", suggested)
-            Using sig As Image = Image.FromFile(target)
-                Assert.Equal(If(extension = ".gif", PixelFormat.Format8bppIndexed, PixelFormat.Format32bppArgb), sig.PixelFormat)
-                Assert.Equal(New Size(400, 100), sig.Size)
-            End Using
+            AssertSig(target)
         Next
         form.Close()
     End Sub

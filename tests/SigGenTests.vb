@@ -1,6 +1,26 @@
 ' The main program's jobs, through its own forms, against the stand-ins that tests/run.sh starts.
 Public Class SigGenTests
 
+    'A new program folder whose version the home site answers so (no answer when Nothing)
+    Private Shared Function ProgramAnswering(ByVal answer As String) As String
+        Dim folder As String = NewProgramFolder()
+        Dim version As String = "1.0.2-" & Guid.NewGuid().ToString("N")
+        File.WriteAllText(folder & "version.txt", version)
+        If answer IsNot Nothing Then WritePage("http://www.siggen-home.example/runchecks/2142siggen_" & version & ".txt", answer)
+        Return folder
+    End Function
+
+    'Starts Form1 in the folder for a start-up that closes it
+    Private Shared Function StartClosing(ByVal folder As String) As _2142SigGen.Form1
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        Try
+            form.Show()
+        Catch ex As NullReferenceException
+            'Mono's Form fails on a form that its Load closed
+        End Try
+        Return form
+    End Function
+
     <Fact>
     Public Sub OptionsOkWritesSettingsThatForm1ReadsBack()
         Dim options As New _2142SigGen.Options
@@ -44,14 +64,12 @@ Public Class SigGenTests
 
     <Fact>
     Public Sub StartUpShowsNewsRefreshesTheDataTableAndListsTemplates()
-        Dim folder As String = NewProgramFolder()
-        File.WriteAllText(folder & "version.txt", "1.0.2news")
-        WritePage("http://www.siggen-home.example/runchecks/2142siggen_1.0.2news.txt", "news:Hello from home")
+        Dim folder As String = ProgramAnswering("news:Hello from home")
         File.WriteAllText(folder & "data_table.txt", "old,x,y")
         MakeTemplate(folder & "src/", "description:x", folder, "Listed")
         Dim form As _2142SigGen.Form1 = NewSigGen(folder)
         Assert.Equal("Hello from home", form.news.Text)
-        Assert.Equal("Version 1.0.2news", form.program_version.Text)
+        Assert.Equal("Version " & File.ReadAllText(folder & "version.txt"), form.program_version.Text)
         Dim table As String() = File.ReadAllLines(folder & "data_table.txt")
         Assert.Contains("player_name,lblPlayerName>,</span>", table)
         Assert.DoesNotContain("old,x,y", table)
@@ -63,17 +81,8 @@ Public Class SigGenTests
     <Fact>
     Public Sub StartUpClosesWhenTheHomeSiteIsSilentOrDisablesIt()
         For Each answer As String In {Nothing, "disabled:Switched off"}
-            Dim folder As String = NewProgramFolder()
-            Dim version As String = "1.0.2-" & Guid.NewGuid().ToString("N")
-            File.WriteAllText(folder & "version.txt", version)
-            If answer IsNot Nothing Then WritePage("http://www.siggen-home.example/runchecks/2142siggen_" & version & ".txt", answer)
             Using boxes As New MessageBoxes
-                Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
-                Try
-                    form.Show()
-                Catch ex As NullReferenceException
-                    'Mono's Form fails on a form that its Load closed
-                End Try
+                Dim form As _2142SigGen.Form1 = StartClosing(ProgramAnswering(answer))
                 Assert.Equal(If(answer Is Nothing, "2142 Sig Generator - Validation Failed", "2142 Sig Generator - Application Disabled"), boxes.Captions.Single())
                 Assert.True(form.IsDisposed)
             End Using
@@ -110,19 +119,12 @@ Public Class SigGenTests
 
     <Fact>
     Public Sub APatchAnswerStartsACopyOfThePatcherAndCloses()
-        Dim folder As String = NewProgramFolder()
-        File.WriteAllText(folder & "version.txt", "1.0.2patch")
-        WritePage("http://www.siggen-home.example/runchecks/2142siggen_1.0.2patch.txt", "patch:Patch now?:p103.zip")
+        Dim folder As String = ProgramAnswering("patch:Patch now?:p103.zip")
         File.WriteAllText(folder & "Patcher.exe", "#!/bin/sh" & vbLf & "echo ""$*"" > """ & folder & "patcher.txt""" & vbLf)
         Run("chmod", "+x " & folder & "Patcher.exe")
         Using boxes As New MessageBoxes
             boxes.Answer = DialogResult.Yes
-            Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
-            Try
-                form.Show()
-            Catch ex As NullReferenceException
-                'Mono's Form fails on a form that its Load closed
-            End Try
+            Dim form As _2142SigGen.Form1 = StartClosing(folder)
             Assert.Equal({"2142 Sig Generator - Patch Available"}, boxes.Captions)
             Assert.True(form.IsDisposed)
         End Using
