@@ -58,6 +58,12 @@ Public Module Helpers
         IO.File.WriteAllText(file, content)
     End Sub
 
+    'Writes an executable script that writes its arguments, after the prefix, into the output file
+    Public Sub WriteRecorder(ByVal file As String, ByVal prefix As String, ByVal output As String)
+        IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & "echo """ & prefix & "$*"" > """ & output & """" & vbLf)
+        Run("chmod", "+x " & file)
+    End Sub
+
     'Runs a command and returns what it printed
     Public Function Run(ByVal command As String, ByVal arguments As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})

@@ -120,8 +120,7 @@ Public Class SigGenTests
     <Fact>
     Public Sub APatchAnswerStartsACopyOfThePatcherAndCloses()
         Dim folder As String = ProgramAnswering("patch:Patch now?:p103.zip")
-        File.WriteAllText(folder & "Patcher.exe", "#!/bin/sh" & vbLf & "echo ""$*"" > """ & folder & "patcher.txt""" & vbLf)
-        Run("chmod", "+x " & folder & "Patcher.exe")
+        WriteRecorder(folder & "Patcher.exe", "", folder & "patcher.txt")
         Using boxes As New MessageBoxes
             boxes.Answer = DialogResult.Yes
             Dim form As _2142SigGen.Form1 = StartClosing(folder)
