@@ -8,8 +8,7 @@ Public Class PatcherTests
     'A patcher in a new program folder whose 2142SigGen.exe is a script that writes down its arguments
     Private Shared Function NewPatcher(ByVal patch As String) As Patcher.Form1
         Dim folder As String = NewProgramFolder()
-        File.WriteAllText(folder & "2142SigGen.exe", "#!/bin/sh" & vbLf & "echo ""started $*"" > """ & folder & "started.txt""" & vbLf)
-        Run("chmod", "+x " & folder & "2142SigGen.exe")
+        WriteRecorder(folder & "2142SigGen.exe", "started ", folder & "started.txt")
         Dim form As New Patcher.Form1
         form.application_path = folder
         form.patch_filename = patch
@@ -51,8 +50,12 @@ Public Class PatcherTests
             window = Run("xdotool", "search --name ""2142 Sig Generator - Patching Failed""")
         End While
         Assert.NotEqual("", window)
-        Run("xdotool", "windowfocus --sync " & window.Split(CChar(vbLf))(0) & " key Return")
-        Assert.True(patcher.WaitForExit(20000))
+        'The window may show before it takes keys: press Return until the patcher closes
+        until = Date.Now.AddSeconds(20)
+        While Not patcher.WaitForExit(1000) And Date.Now < until
+            Run("xdotool", "windowfocus --sync " & window.Split(CChar(vbLf))(0) & " key Return")
+        End While
+        Assert.True(patcher.HasExited)
     End Sub
 
     <Fact>
