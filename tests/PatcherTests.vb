@@ -12,6 +12,8 @@ Public Class PatcherTests
         Dim form As New Patcher.Form1
         form.application_path = folder
         form.patch_filename = patch
+        'Its window takes the bar's updates (Show would also run Form1_Load, which reads the test host's command line)
+        Dim window As IntPtr = form.Handle
         form.UtilityThread = New Thread(AddressOf form.DownloadPatch)
         form.UtilityThread.Start()
         Return form
@@ -63,6 +65,7 @@ Public Class PatcherTests
         Dim name As String = MakePatch(New Dictionary(Of String, Byte()) From {{"version.txt", Text.Encoding.ASCII.GetBytes("1.0.3")}, {"extra.dat", New Byte(200000) {}}})
         Dim form As Patcher.Form1 = NewPatcher(name)
         form.UtilityThread.Join()
+        Application.DoEvents()
         Assert.Equal("1.0.3", File.ReadAllText(form.application_path & "version.txt"))
         Assert.Equal(200001, New FileInfo(form.application_path & "extra.dat").Length)
         Assert.False(File.Exists(form.application_path & name))
@@ -89,6 +92,7 @@ Public Class PatcherTests
             Dim form As Patcher.Form1 = NewPatcher(name)
             Dim until As Date = Date.Now.AddSeconds(20)
             While form.download_progress.Value = 0 And Date.Now < until
+                Application.DoEvents()
                 Thread.Sleep(50)
             End While
             Dim cancel As MethodInfo = GetType(Patcher.Form1).GetMethod("cancel_patch_Click", BindingFlags.NonPublic Or BindingFlags.Instance)

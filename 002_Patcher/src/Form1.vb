@@ -63,7 +63,12 @@ Public Class Form1
     Public cancelled As Boolean = False
 
     Private Sub FtpConnection1_BytesTransferred(ByVal sender As Object, ByVal e As EnterpriseDT.Net.Ftp.BytesTransferredEventArgs) Handles FTPDownload.BytesTransferred
-        Dim download_percentage As Object = (e.ByteCount / FileSize) * 100
+        'Hand the byte count to the window's thread, which sets the bar
+        Me.BeginInvoke(New UpdateProgressBarDelegate(AddressOf UpdateProgressBar), e.ByteCount)
+    End Sub
+
+    Private Sub UpdateProgressBar(ByVal byteCount As Long)
+        Dim download_percentage As Object = (byteCount / FileSize) * 100
 
         download_progress.Value = CInt(download_percentage)
     End Sub
