@@ -96,7 +96,9 @@ Public Class GenerateTests
             form.pid.Text = ""
             form.generate_sig.PerformClick()
             Generate(form, "NoSuchPlayer")
-            Assert.Equal({"Invalid Name / PID", "Player Not Found"}, boxes.Captions)
+            Generate(form, "99999999")
+            Assert.Equal({"Invalid Name / PID", "Player Not Found", "Player Not Found"}, boxes.Captions)
+            Assert.Equal("Check You Have Entered a Valid PID", boxes.Messages(2))
         End Using
         Assert.Equal("", form.last_working_pid)
         form.Close()
