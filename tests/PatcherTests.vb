@@ -6,10 +6,11 @@ Imports ICSharpCode.SharpZipLib.Zip
 Public Class PatcherTests
 
     'A patcher in a new program folder whose 2142SigGen.exe is a script that writes down its arguments
-    Private Shared Function NewPatcher(ByVal patch As String) As Patcher.Form1
+    Private Shared Function NewPatcher(ByVal patch As String, Optional ByVal statusThreads As List(Of Integer) = Nothing) As Patcher.Form1
         Dim folder As String = NewProgramFolder()
         WriteRecorder(folder & "2142SigGen.exe", "started ", folder & "started.txt")
         Dim form As New Patcher.Form1
+        If statusThreads IsNot Nothing Then AddHandler form.status_text.TextChanged, Sub() statusThreads.Add(Thread.CurrentThread.ManagedThreadId)
         form.application_path = folder
         form.patch_filename = patch
         'Its window takes the bar's updates (Show would also run Form1_Load, which reads the test host's command line)
@@ -63,9 +64,13 @@ Public Class PatcherTests
     <Fact>
     Public Sub DownloadUnpacksThePatchRemovesItAndStartsTheMainProgram()
         Dim name As String = MakePatch(New Dictionary(Of String, Byte()) From {{"version.txt", Text.Encoding.ASCII.GetBytes("1.0.3")}, {"extra.dat", New Byte(200000) {}}})
-        Dim form As Patcher.Form1 = NewPatcher(name)
+        Dim statusThreads As New List(Of Integer)
+        Dim form As Patcher.Form1 = NewPatcher(name, statusThreads)
         form.UtilityThread.Join()
         Application.DoEvents()
+        'The status is shown by the window's own thread
+        Assert.Equal(4, statusThreads.Count)
+        Assert.All(statusThreads, Sub(t) Assert.Equal(Thread.CurrentThread.ManagedThreadId, t))
         Assert.Equal("1.0.3", File.ReadAllText(form.application_path & "version.txt"))
         Assert.Equal(200001, New FileInfo(form.application_path & "extra.dat").Length)
         Assert.False(File.Exists(form.application_path & name))

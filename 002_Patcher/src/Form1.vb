@@ -70,7 +70,11 @@ Public Class Form1
     Private Sub UpdateProgressBar(ByVal byteCount As Long)
         Dim download_percentage As Object = (byteCount / FileSize) * 100
 
-        download_progress.Value = CInt(download_percentage)
+        If FileSize > 0 Then download_progress.Value = CInt(download_percentage)
+    End Sub
+
+    Private Sub UpdateStatus(ByVal text As String)
+        status_text.Text = text
     End Sub
 
     Public Sub DownloadPatch()
@@ -81,7 +85,7 @@ Public Class Form1
             FTPDownload.RemoteHost = "ftp.patchserver.example"
             FTPDownload.Connect()
 
-            status_text.Text = "Connecting To Patch Server.."
+            Me.BeginInvoke(New UpdateStatusDelegate(AddressOf UpdateStatus), "Connecting To Patch Server..")
 
             FTPDownload.Login("anonymous@patchserver.example", "")
 
@@ -96,11 +100,11 @@ Public Class Form1
             'Get the filesize of the patch we are downloading
             FileSize = CInt(FTPDownload.Size(patch_filename))
 
-            status_text.Text = "Downloading..."
+            Me.BeginInvoke(New UpdateStatusDelegate(AddressOf UpdateStatus), "Downloading...")
             FTPDownload.Get(application_path & patch_filename, patch_filename)
 
             FTPDownload.Quit()
-            status_text.Text = "Patching.."
+            Me.BeginInvoke(New UpdateStatusDelegate(AddressOf UpdateStatus), "Patching..")
             System.Threading.Thread.Sleep(1000)
             'Extract the downloaded zip
             Dim fExtract As New ICSharpCode.SharpZipLib.Zip.FastZip
@@ -122,7 +126,7 @@ Public Class Form1
             p.StartInfo.Arguments = "lpf"
             p.Start()
 
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Close))
 
         End Try
 
@@ -130,7 +134,7 @@ Public Class Form1
     End Sub
 
     Sub TidyAndClose()
-        status_text.Text = "Restarting.."
+        Me.BeginInvoke(New UpdateStatusDelegate(AddressOf UpdateStatus), "Restarting..")
         'Delete the patch archive
         Try
             System.IO.File.Delete(application_path & patch_filename)
@@ -146,10 +150,11 @@ Public Class Form1
         p.Start()
 
         'Close this application
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Public Delegate Sub UpdateProgressBarDelegate(ByVal byteCount As Long)
+    Public Delegate Sub UpdateStatusDelegate(ByVal text As String)
 
 
 End Class
