@@ -34,9 +34,10 @@ Namespace EnterpriseDT.Net.Ftp
         Public Sub New()
         End Sub
 
-        'Connects to the host at once
-        Public Sub New(ByVal remoteHost As String)
+        'Connects to the host's port at once
+        Public Sub New(ByVal remoteHost As String, ByVal controlPort As Integer)
             Me.RemoteHost = remoteHost
+            ftp.Port = controlPort
             Connect()
         End Sub
 

@@ -39,7 +39,7 @@ Public Class GenerateTests
     Private Shared Function Generate(ByVal form As _2142SigGen.Form1, ByVal player As String) As Bitmap
         form.pid.Text = player
         form.generate_sig.PerformClick()
-        form.UtilityThread.Join()
+        WaitForWorker(form.UtilityThread)
         Return CType(form.sig_display.Image, Bitmap)
     End Function
 
@@ -52,7 +52,12 @@ Public Class GenerateTests
     <Fact>
     Public Sub GenerateDrawsTheFetchedStatsOntoTheBackground()
         Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
+        Dim statusThreads As New List(Of Integer)
+        AddHandler form.status_text.TextChanged, Sub() statusThreads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         Dim sig As Bitmap = Generate(form, "SamplePlayer")
+        'The status is shown by the window's own thread
+        Assert.NotEmpty(statusThreads)
+        Assert.All(statusThreads, Sub(t) Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, t))
         Assert.Equal("81234567", form.last_working_pid)
         Assert.Contains("TestClan", form.retrieved_player_stats)
         Dim expected As Color() = {Color.Red, Color.Magenta, Color.Orange, Color.Purple, Color.Brown, Color.Pink, Color.Olive, Color.White}
@@ -115,23 +120,31 @@ Public Class GenerateTests
     End Sub
 
     <Fact>
-    Public Sub FtpSigUploadsAPalettedGifAndAPng()
+    Public Sub FtpSigUploadsAPalettedGifAndAPngToTheSetPort()
         Dim form As _2142SigGen.Form1 = Pick(SampleProgram(SampleLayout))
         Generate(form, "SamplePlayer")
-        Dim sigs As String = FtpRoot & "upload/sigs/"
-        Directory.CreateDirectory(sigs)
+        Directory.CreateDirectory(FtpRoot & "upload/sigs/")
+        'A second server on another port
+        Dim other As String = NewProgramFolder()
+        Directory.CreateDirectory(other & "sigs")
+        Dim server As Process = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p 2121 -w -u siggen -P sigpass -d " & other) With {.UseShellExecute = False})
+        Threading.Thread.Sleep(1500)
         Dim password As String = New _2142SigGen.Options().ObfuscateString("sigpass")
-        For Each upload As String() In {New String() {"Passive", ".gif", "Y"}, New String() {"Active", ".png", "W"}}
-            Dim name As String = "sig" & Guid.NewGuid().ToString("N")
-            File.WriteAllText(form.application_path & "settings.txt", String.Join(",", {"", "", "Sample", name, "N", "localhost", "21", "siggen", password, upload(0), "sigs", upload(1), upload(2), "12345678"}))
-            Using boxes As New MessageBoxes
-                boxes.Answer = DialogResult.No
-                form.ftp_sig.PerformClick()
-                form.UtilityThread.Join()
-                Assert.Equal(If(upload(2) = "W", {"File " & name & ".png Upload Complete"}, {}), boxes.Captions)
-            End Using
-            AssertSig(sigs & name & upload(1))
-        Next
+        Try
+            For Each upload As String() In {New String() {"Passive", ".gif", "Y", "21", FtpRoot & "upload/"}, New String() {"Active", ".png", "W", "2121", other}}
+                Dim name As String = "sig" & Guid.NewGuid().ToString("N")
+                File.WriteAllText(form.application_path & "settings.txt", String.Join(",", {"", "", "Sample", name, "N", "localhost", upload(3), "siggen", password, upload(0), "sigs", upload(1), upload(2), "12345678"}))
+                Using boxes As New MessageBoxes
+                    boxes.Answer = DialogResult.No
+                    form.ftp_sig.PerformClick()
+                    WaitForWorker(form.UtilityThread)
+                    Assert.Equal(If(upload(2) = "W", {"File " & name & ".png Upload Complete"}, {}), boxes.Captions)
+                End Using
+                AssertSig(upload(4) & "sigs/" & name & upload(1))
+            Next
+        Finally
+            server.Kill()
+        End Try
         form.Close()
     End Sub
 
@@ -232,6 +245,23 @@ Public Class GenerateTests
         Assert.True(SameColour(sig.GetPixel(175, 12), Background))
         Dim text As Integer() = TextColumns(sig, 22)
         Assert.InRange((text.Min() + text.Max()) / 2, 197, 203)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ImageAndTimeLinesDrawOnlyWhatTheyAsk()
+        Dim folder As String = NewProgramFolder()
+        File.WriteAllText(folder & "data_table.txt", String.Join(vbLf, {"time_total", "time_lone_wolf", "time_squad_member", "time_squad_leader", "time_commander"}.Select(Function(t) t & ",<" & t & ",</" & t & ">")))
+        MakeImage(folder & "images/white.png", Color.White)
+        Dim form As _2142SigGen.Form1 = NewSigGen(folder, False)
+        'An image from the program's folder at half opacity is laid once over the background
+        Dim sig As Bitmap = Draw(form, "image:images\white.png,0,0,16,16,50", "")
+        Assert.InRange(sig.GetPixel(8, 8).R, 130, 140)
+        'A pie in colours whose names hold "ar" draws no bar over its corner
+        Dim times As String = "<time_total>3 07:15:00</time_total><time_lone_wolf>1 00:00:00</time_lone_wolf><time_squad_member>1 00:00:00</time_squad_member><time_squad_leader>0 12:00:00</time_squad_leader><time_commander>0 01:00:00</time_commander>"
+        sig = Draw(form, "time:pie,300,20,60,60,DarkRed,DarkBlue,DarkOrange,DarkGreen,100", times)
+        Assert.False(SameColour(sig.GetPixel(330, 50), Background))
+        Assert.True(SameColour(sig.GetPixel(302, 22), Background))
         form.Close()
     End Sub
 

@@ -64,6 +64,13 @@ Public Module Helpers
         Run("chmod", "+x " & file)
     End Sub
 
+    'Waits for a worker thread, handling the window's messages meanwhile, as the worker hands its changes of the window to the window's thread
+    Public Sub WaitForWorker(ByVal worker As Thread)
+        While Not worker.Join(20)
+            Application.DoEvents()
+        End While
+    End Sub
+
     'Runs a command and returns what it printed
     Public Function Run(ByVal command As String, ByVal arguments As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})

@@ -115,6 +115,20 @@ Public Class SigGenTests
             Assert.True(contact.IsDisposed)
         End Using
         Assert.Contains(File.ReadAllLines(WebLog), Function(l) l.Contains("/2142sg/contact.php?cat=Bug&msg=It+%26+works&from=Anon "))
+        'A feedback form that can't be reached: the message is kept and not said to be sent
+        Dim page As String = WebFolder & "www.sigtool-feedback.example/2142sg/contact.php"
+        File.Move(page, page & ".off")
+        Using boxes As New MessageBoxes
+            Dim contact As New _2142SigGen.Contact
+            contact.Show()
+            contact.message.Text = "Kept"
+            contact.submit_comment.PerformClick()
+            File.Move(page & ".off", page)
+            Assert.Equal({"Feedback Not Sent"}, boxes.Captions)
+            Assert.False(contact.IsDisposed)
+            Assert.Equal("Kept", contact.message.Text)
+            contact.Close()
+        End Using
     End Sub
 
     <Fact>

@@ -43,19 +43,18 @@ Public Class Contact
             Dim line As String
             line = rdr.readline
             Dim text As String
-            While Not text Is Nothing
+            While Not line Is Nothing
                 text += line
-                text = rdr.readline
+                line = rdr.readline
             End While
             rdr.close()
-        Catch
-        Finally
-            ' Finally runs whether or not the request succeeded, so the confirmation and close
-            ' always happen.
             MsgBox("Thanks for your message - if you entered your email address I'll get back to you as soon as I " + _
-                        "can.", MsgBoxStyle.Critical, "Feedback Sent")
+                        "can.", MsgBoxStyle.Information, "Feedback Sent")
 
             Me.Close()
+        Catch
+            ' The message stays in the form, so that it can be sent again
+            MsgBox("Your message could not be sent - please try again later", MsgBoxStyle.Critical, "Feedback Not Sent")
         End Try
 
 

@@ -108,7 +108,7 @@ Public Class Form1
 
     Public Sub MainThread()
 
-        disableui()
+        OnWindowThread(AddressOf disableui)
         last_working_pid = ""
 
         Dim player_id As String = ""
@@ -135,7 +135,7 @@ Public Class Form1
                 stored_pid = pid.Text
             Catch ex As Exception
                 Try
-                    status_text.Text = "Status: Searching For Player..."
+                    OnWindowThread(Sub() status_text.Text = "Status: Searching For Player...")
                     Dim string_in As String = GetWebPage("http://www.battlefield.ea.com/battlefield/bf2142/PlayerStats/PlayerSearchBox.aspx?Lang=US&SrchName=" & pid.Text & "&PID=&Profiles=")
 
                     Dim start_point As Integer = InStr(string_in.ToLower, "_lblnickname>" & Trim(pid.Text).ToLower & "</span>") - 5
@@ -150,7 +150,7 @@ Public Class Form1
 
                 Catch ex2 As Exception
                     MsgBox("Check You Have Entered a Valid Player Name", MsgBoxStyle.Critical, "Player Not Found")
-                    enableui()
+                    OnWindowThread(AddressOf enableui)
                     Exit Sub
                 End Try
             End Try
@@ -159,11 +159,11 @@ Public Class Form1
 
         'Retrieve the data
         If retrieved_player_stats = "" Then
-            status_text.Text = "Status: Retrieving Player Summary..."
+            OnWindowThread(Sub() status_text.Text = "Status: Retrieving Player Summary...")
             retrieved_player_stats = GetWebPage("http://battlefield.ea.com/battlefield/bf2142/PlayerSummary.aspx?Lang=us&PID=" & player_id & "&SrchName=&Profiles=")
-            status_text.Text = "Status: Retrieving Player Awards..."
+            OnWindowThread(Sub() status_text.Text = "Status: Retrieving Player Awards...")
             retrieved_player_stats = retrieved_player_stats & GetWebPage("http://battlefield.ea.com/battlefield/bf2142/Awards.aspx?Lang=us&PID=" & player_id & "&SrchName=&Profiles=")
-            status_text.Text = "Status: Retrieving Player Details..."
+            OnWindowThread(Sub() status_text.Text = "Status: Retrieving Player Details...")
             retrieved_player_stats = retrieved_player_stats & GetWebPage("http://battlefield.ea.com/battlefield/bf2142/PlayerDetails.aspx?Lang=us&PID=" & player_id & "&SrchName=&Profiles=")
 
             Dim wins_and_losses As String = Strings.Right(retrieved_player_stats, Len(retrieved_player_stats) - InStr(retrieved_player_stats, "MainContent_OverviewContent1_lblWLRatio>") - Len("MainContent_OverviewContent1_lblWLRatio>") + 1)
@@ -198,7 +198,7 @@ Public Class Form1
 
             Catch ex As Exception
                 MsgBox("Check You Have Entered a Valid PID", MsgBoxStyle.Critical, "Player Not Found")
-                enableui()
+                OnWindowThread(AddressOf enableui)
                 Exit Sub
             End Try
 
@@ -208,7 +208,7 @@ Public Class Form1
             player_id = stored_pid
         End If
 
-        status_text.Text = "Status: Retrieving Template URL's..."
+        OnWindowThread(Sub() status_text.Text = "Status: Retrieving Template URL's...")
 
         'Now retrieve the template information
         LayoutFile = "Layout.txt"
@@ -239,25 +239,25 @@ Public Class Form1
         retrieved_player_stats = ApplyConversionTable(retrieved_player_stats)
 
         'Generate the sig
-        status_text.Text = "Status: Generating Signature..."
+        OnWindowThread(Sub() status_text.Text = "Status: Generating Signature...")
         fs = New System.IO.FileStream(temp_path & "Background.png", IO.FileMode.Open, IO.FileAccess.Read)
         working_image = System.Drawing.Bitmap.FromStream(fs)
         fs.Close()
         GenerateSig(retrieved_player_stats)
-        sig_display.Image = working_image
+        OnWindowThread(Sub() sig_display.Image = working_image)
         working_image = Nothing
 
         last_working_pid = player_id
 
-        enableui()
+        OnWindowThread(AddressOf enableui)
 
         temp_path = application_path & "tmp\"
 
         If developer_mode = True Then
-            template.Enabled = False
+            OnWindowThread(Sub() template.Enabled = False)
         End If
 
-        status_text.Text = "Idle"
+        OnWindowThread(Sub() status_text.Text = "Idle")
 
     End Sub
 
@@ -270,6 +270,7 @@ Public Class Form1
 
             Do
                 temp_value = valuesReader.ReadLine
+                If temp_value Is Nothing Then Exit Do
                 actual_values = Split(temp_value, ",")
 
                 string_in = string_in.Replace(actual_values(0), actual_values(1))
@@ -624,7 +625,7 @@ Public Class Form1
                     Layout = Layout.ToLower
                     Layout = Layout.Replace("image:", "")
                     If Strings.Left(Layout, 7) = "images\" Then
-                        AddImage(Layout)
+                        'Images from the program's folder keep their path
                     ElseIf developer_mode = True Then
                         Layout = "dev\" & Layout
                     Else
@@ -896,12 +897,12 @@ Public Class Form1
                     '----- PIE CHART
                     Layout = dor & "," & dol & "," & dos & "," & dosl & "," & doc & "," & Layout
 
-                    If InStr(Layout, "ie") > 0 Then
+                    If InStr(Layout, "pie,") > 0 Then
                         Layout = Layout.Replace("pie,", "")
                         DrawTimePie(Layout)
                     End If
 
-                    If InStr(Layout, "ar") > 0 Then
+                    If InStr(Layout, "bar,") > 0 Then
                         Layout = Layout.Replace("bar,", "")
                         DrawTimeBar(Layout)
                     End If
@@ -1049,7 +1050,7 @@ Public Class Form1
             End If
 
             'Resize Image if needed
-            If temp_bitmap_before.Width + temp_bitmap_before.Height <> length + width Then
+            If temp_bitmap_before.Width <> length Or temp_bitmap_before.Height <> width Then
                 temp_bitmap_before = ImageResize(temp_bitmap_before, length, width)
             End If
 
@@ -1277,6 +1278,10 @@ Public Class Form1
         Dim text_area As New RectangleF(vWidth, CSng(strArray(7)), 0, 0)
 
         graphics_object.DrawString(strArray(0), fontObject, myBrush, text_area)
+        g.Dispose()
+        graphics_object.Dispose()
+        fontObject.Dispose()
+        myBrush.Dispose()
 
         working_image = temp_object
 
@@ -1452,6 +1457,15 @@ Public Class Form1
         status_text.Text = "Idle"
     End Sub
 
+    'Makes a change to the window on the window's thread, which alone may touch its controls
+    Sub OnWindowThread(ByVal change As MethodInvoker)
+        If InvokeRequired Then
+            Invoke(change)
+        Else
+            change()
+        End If
+    End Sub
+
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Check for the temporary file
@@ -1498,6 +1512,7 @@ Public Class Form1
                 If new_version(0).ToLower() = "disabled" Then
                     MsgBox(new_version(1), MsgBoxStyle.Critical, "2142 Sig Generator - Application Disabled")
                     Me.Close()
+                    Exit Sub
                 End If
 
                 Try
@@ -1516,6 +1531,7 @@ Public Class Form1
                         'Proceeding With Update
                         OpenBrowser("http://" & new_version(2))
                         Me.Close()
+                        Exit Sub
                     End If
 
                 Else
@@ -1538,6 +1554,7 @@ Public Class Form1
                                 new_process.Start()
 
                                 Me.Close()
+                                Exit Sub
 
                             End If
 
@@ -1554,6 +1571,7 @@ Public Class Form1
         Catch ex As Exception
             MsgBox("Could Not Connect To Application Homepage - Application Will Now Terminate", MsgBoxStyle.Critical, "2142 Sig Generator - Validation Failed")
             Me.Close()
+            Exit Sub
         End Try
 
 LPF:
@@ -1816,7 +1834,7 @@ LPF:
 
         Try
 
-            status_text.Text = "Connecting..."
+            OnWindowThread(Sub() status_text.Text = "Connecting...")
 
             Dim reader As New System.IO.StreamReader(application_path & "settings.txt")
             Dim layout As String = reader.ReadLine
@@ -1847,10 +1865,10 @@ LPF:
             End If
 
             Dim client As FTPClient = Nothing
-            client = New FTPClient(ftp_server)
-            status_text.Text = "Logging In.."
+            client = New FTPClient(ftp_server, CInt(ftp_port))
+            OnWindowThread(Sub() status_text.Text = "Logging In..")
             client.Login(ftp_user, ftp_password)
-            status_text.Text = "Setting Up Transfer.."
+            OnWindowThread(Sub() status_text.Text = "Setting Up Transfer..")
 
             If ftp_mode = "Passive" Then
                 client.ConnectMode = FTPConnectMode.PASV
@@ -1861,9 +1879,9 @@ LPF:
             client.TransferType = FTPTransferType.BINARY
 
             client.ChDir(ftp_directory)
-            status_text.Text = "Uploading File " & ftp_filename & "..."
+            OnWindowThread(Sub() status_text.Text = "Uploading File " & ftp_filename & "...")
             client.Put(application_path & "tmp\" & ftp_filename, ftp_filename)
-            status_text.Text = "Disconnecting.."
+            OnWindowThread(Sub() status_text.Text = "Disconnecting..")
             client.Quit()
 
             If actual_values(12) = "W" Then
@@ -1881,13 +1899,13 @@ LPF:
                 Else
 
                     'copy to clipboard
-                    System.Windows.Forms.Clipboard.SetDataObject("http://www.siggen-home.example/sig_upload/" & ftp_filename, True)
+                    OnWindowThread(Sub() System.Windows.Forms.Clipboard.SetDataObject("http://www.siggen-home.example/sig_upload/" & ftp_filename, True))
 
                 End If
 
             Else
 
-                status_text.Text = "Successfully Uploaded " & ftp_filename
+                OnWindowThread(Sub() status_text.Text = "Successfully Uploaded " & ftp_filename)
                 System.Threading.Thread.Sleep(1000)
 
             End If
@@ -1896,7 +1914,7 @@ LPF:
             MsgBox("Check Your FTP Settings and Default File Name", MsgBoxStyle.Critical, "FTP Failed")
         End Try
 
-        status_text.Text = "Idle"
+        OnWindowThread(Sub() status_text.Text = "Idle")
 
     End Sub
 
@@ -2221,6 +2239,7 @@ LPF:
             requestStream.Write(buffer, 0, bytesRead)
         Loop
         requestStream.Write(footerbytes, 0, footerbytes.Length)
+        filestream.Close()
 
         requestStream.Flush()
         requestStream.Close()
@@ -2228,6 +2247,8 @@ LPF:
         Dim responseStream As IO.Stream = wResponse.GetResponseStream
         Dim streamReader As New IO.StreamReader(responseStream)
         UploadFile = streamReader.ReadToEnd
+        streamReader.Close()
+        wResponse.Close()
     End Function
 
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
