@@ -60,13 +60,13 @@ Public Class Contact
 
     End Sub
 
-    Private Sub email_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles email.Click
+    Private Sub email_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles email.Click
         If sender.text = "<email address> (optional)" Then
             sender.text = ""
         End If
     End Sub
 
-    Private Sub contact_type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub contact_type_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
          contact_type.Click
         ' Only the placeholder becomes the default category; a category already chosen is kept.
         If sender.text = "<feedback type>" Then
@@ -74,7 +74,7 @@ Public Class Contact
         End If
     End Sub
 
-    Private Sub message_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles message.Click
+    Private Sub message_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles message.Click
         If sender.text = "<your message>" Then
             sender.text = ""
         End If
@@ -84,7 +84,7 @@ Public Class Contact
         Me.Close()
     End Sub
 
-    Private Sub email_TextChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles email.TextChanged
+    Private Sub email_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles email.TextChanged
 
     End Sub
 

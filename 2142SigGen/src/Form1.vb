@@ -2252,12 +2252,12 @@ LPF:
     End Function
 
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
-        Dim new_options As New Contact
-        new_options.ShowDialog()
+        Dim new_contact As New Contact
+        new_contact.ShowDialog()
     End Sub
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
-        Dim new_options As New About
-        new_options.ShowDialog()
+        Dim new_about As New About
+        new_about.ShowDialog()
     End Sub
 End Class

@@ -62,7 +62,7 @@ Public Class Form1
     Public WithEvents FTPDownload As New EnterpriseDT.Net.Ftp.FTPClient
     Public cancelled As Boolean = False
 
-    Private Sub FtpConnection1_BytesTransferred(ByVal sender As Object, ByVal e As EnterpriseDT.Net.Ftp.BytesTransferredEventArgs) Handles FTPDownload.BytesTransferred
+    Private Sub FTPDownload_BytesTransferred(ByVal sender As Object, ByVal e As EnterpriseDT.Net.Ftp.BytesTransferredEventArgs) Handles FTPDownload.BytesTransferred
         'Hand the byte count to the window's thread, which sets the bar
         Me.BeginInvoke(New UpdateProgressBarDelegate(AddressOf UpdateProgressBar), e.ByteCount)
     End Sub
