@@ -345,7 +345,7 @@ Public Class Form1
                     Dim found_values() As String
                     Dim joined_text As String
                     Dim text_value As String
-                    Dim gap As String
+                    Dim alignment As String
                     Dim u As Integer
                     Dim v As Integer
                     Dim x As String
@@ -355,17 +355,17 @@ Public Class Form1
                     '----- Look For }
                     If InStr(args, "}") > 0 Then
                         'preload alignment
-                        gap = "L"
+                        alignment = "L"
                         If Strings.Right(args.ToLower, 2) = ",c" Then
-                            gap = "C"
+                            alignment = "C"
                             args = Strings.Left(args, args.Length - 2)
                         End If
                         If Strings.Right(args.ToLower, 2) = ",r" Then
-                            gap = "R"
+                            alignment = "R"
                             args = Strings.Left(args, args.Length - 2)
                         End If
                         If Strings.Right(args.ToLower, 2) = ",l" Then
-                            gap = "L"
+                            alignment = "L"
                             args = Strings.Left(args, args.Length - 2)
                         End If
                         words = Split(args, ",")
@@ -415,7 +415,7 @@ Public Class Form1
                                 End If
                             End If
                         Next
-                        args = text_value & "," & args & "," & gap
+                        args = text_value & "," & args & "," & alignment
                         text_value = ""
                     End If
 
@@ -945,8 +945,8 @@ Public Class Form1
 
         Dim startx As Integer = CInt(time_degree(5))
         Dim starty As Integer = CInt(time_degree(6))
-        Dim pieheight As Integer = CInt(time_degree(7))
-        Dim width As Integer = CInt(time_degree(8))
+        Dim piewidth As Integer = CInt(time_degree(7))
+        Dim pieheight As Integer = CInt(time_degree(8))
 
 
         Dim degreesm As Integer
@@ -954,16 +954,16 @@ Public Class Form1
         degreesm = -90
         sweep = degreesl
         graphics_object.SmoothingMode = SmoothingMode.AntiAlias
-        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(9)))), startx, starty, pieheight, width, degreesm, sweep)
+        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(9)))), startx, starty, piewidth, pieheight, degreesm, sweep)
         degreesm = degreesm + degreesl
         sweep = degreesw
-        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(10)))), startx, starty, pieheight, width, degreesm, sweep)
+        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(10)))), startx, starty, piewidth, pieheight, degreesm, sweep)
         degreesm = degreesm + degreesw
         sweep = degreesb
-        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(11)))), startx, starty, pieheight, width, degreesm, sweep)
+        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(11)))), startx, starty, piewidth, pieheight, degreesm, sweep)
         degreesm = -90
         sweep = degreesa * -1
-        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(12)))), startx, starty, pieheight, width, degreesm, sweep)
+        graphics_object.FillPie(New System.Drawing.SolidBrush(Color.FromArgb(CInt(time_degree(13) * 2.55), Color.FromName(time_degree(12)))), startx, starty, piewidth, pieheight, degreesm, sweep)
 
         working_image = temp_object
 
@@ -1001,11 +1001,11 @@ Public Class Form1
         Dim nop() As String = Split(time_in, ">")
         time_in = nop(1)
         Dim formatted_time() As String = Split(time_in, ":")
-        Dim DayLenght As String = CInt(formatted_time(0) * 1440) + CInt(formatted_time(1) * 60) + CInt(formatted_time(2))
-        If DayLenght = "0" Then
-            DayLenght = "1"
+        Dim minutes As String = CInt(formatted_time(0) * 1440) + CInt(formatted_time(1) * 60) + CInt(formatted_time(2))
+        If minutes = "0" Then
+            minutes = "1"
         End If
-        Return DayLenght
+        Return minutes
 
     End Function
 
@@ -1013,11 +1013,11 @@ Public Class Form1
 
         Dim strArray() As String = textstring.Split(",")
 
-        Dim vWidth As Integer = CInt(strArray(1))
-        Dim vHeight As Integer = CInt(strArray(2))
+        Dim x_pos As Integer = CInt(strArray(1))
+        Dim y_pos As Integer = CInt(strArray(2))
 
-        Dim length As Integer = CInt(strArray(3))
-        Dim width As Integer = CInt(strArray(4))
+        Dim x_size As Integer = CInt(strArray(3))
+        Dim y_size As Integer = CInt(strArray(4))
 
         Dim graphics_object As Graphics = Nothing
         Dim temp_object As Bitmap = working_image
@@ -1050,15 +1050,15 @@ Public Class Form1
             End If
 
             'Resize Image if needed
-            If temp_bitmap_before.Width <> length Or temp_bitmap_before.Height <> width Then
-                temp_bitmap_before = ImageResize(temp_bitmap_before, length, width)
+            If temp_bitmap_before.Width <> x_size Or temp_bitmap_before.Height <> y_size Then
+                temp_bitmap_before = ImageResize(temp_bitmap_before, x_size, y_size)
             End If
 
             'Use different mode if templates compatibility
             If template_compatibility = "" Then
-                graphics_object.DrawImage(temp_bitmap_before, vWidth, vHeight)
+                graphics_object.DrawImage(temp_bitmap_before, x_pos, y_pos)
             Else
-                graphics_object.DrawImage(temp_bitmap_before, vWidth, vHeight, length, width)
+                graphics_object.DrawImage(temp_bitmap_before, x_pos, y_pos, x_size, y_size)
             End If
 
             working_image = temp_object
@@ -1261,7 +1261,7 @@ Public Class Form1
         Dim stringWidth As Integer = stringSize.Width
 
         Dim align_mode As String = "l"
-        Dim vWidth As Integer = CInt(strArray(6))
+        Dim x_pos As Integer = CInt(strArray(6))
 
         Try
             align_mode = strArray(8).ToLower
@@ -1270,12 +1270,12 @@ Public Class Form1
 
         Select Case align_mode
             Case "c"
-                vWidth = vWidth - CDbl(stringWidth / 2)
+                x_pos = x_pos - CDbl(stringWidth / 2)
             Case "r"
-                vWidth = vWidth - stringWidth
+                x_pos = x_pos - stringWidth
         End Select
 
-        Dim text_area As New RectangleF(vWidth, CSng(strArray(7)), 0, 0)
+        Dim text_area As New RectangleF(x_pos, CSng(strArray(7)), 0, 0)
 
         graphics_object.DrawString(strArray(0), fontObject, myBrush, text_area)
         g.Dispose()
@@ -1291,20 +1291,20 @@ Public Class Form1
 
         Dim strArray() As String = textstring.Split(",")
 
-        Dim vWidth As Integer = CInt(strArray(1))
-        Dim vHeight As Integer = CInt(strArray(2))
+        Dim x_pos As Integer = CInt(strArray(1))
+        Dim y_pos As Integer = CInt(strArray(2))
 
-        Dim length As Integer = CInt(strArray(3))
-        Dim width As Integer = CInt(strArray(4))
+        Dim x_size As Integer = CInt(strArray(3))
+        Dim y_size As Integer = CInt(strArray(4))
 
         Dim graphics_object As Graphics = Nothing
         Dim temp_object As Bitmap = CType(Me.sig_display.Image, Bitmap)
         graphics_object = Graphics.FromImage(temp_object)
 
         If retrieved_player_stats = "" Then
-            Dim temp_bitmap_before As Bitmap = ImageResize(System.Drawing.Image.FromFile(application_path & "images\awards\" & strArray(0) & "_off.png"), length, width)
+            Dim temp_bitmap_before As Bitmap = ImageResize(System.Drawing.Image.FromFile(application_path & "images\awards\" & strArray(0) & "_off.png"), x_size, y_size)
             temp_bitmap_before.MakeTransparent(Color.White)
-            graphics_object.DrawImage(temp_bitmap_before, vWidth, vHeight)
+            graphics_object.DrawImage(temp_bitmap_before, x_pos, y_pos)
         Else
             Dim result As Object = strArray(0)
             If InStr(retrieved_player_stats, result & "_on") > 0 Then result = result & "_on.png" Else result = result & "_off.png"
@@ -1313,7 +1313,7 @@ Public Class Form1
                 Dim temp_bitmap_before As Bitmap = System.Drawing.Bitmap.FromStream(fs)
                 fs.Close()
                 temp_bitmap_before.MakeTransparent(Color.White)
-                graphics_object.DrawImage(temp_bitmap_before, vWidth, vHeight)
+                graphics_object.DrawImage(temp_bitmap_before, x_pos, y_pos)
             End If
         End If
 
@@ -1596,13 +1596,13 @@ LPF:
 
             'Update the conversion_table.txt
             Try
-                Dim data_table_array() As String = Split(GetWebPage("http://www.siggen-home.example/2142sg/conversion_table.txt"), ",")
+                Dim conversion_table_array() As String = Split(GetWebPage("http://www.siggen-home.example/2142sg/conversion_table.txt"), ",")
                 Dim i2 As Integer = 2
                 Dim file As System.IO.StreamWriter
                 file = IO.File.CreateText(application_path & "conversion_table.txt")
 
-                Do Until i2 > data_table_array.Length
-                    file.WriteLine(data_table_array(i2 - 2) & "," & data_table_array(i2 - 1))
+                Do Until i2 > conversion_table_array.Length
+                    file.WriteLine(conversion_table_array(i2 - 2) & "," & conversion_table_array(i2 - 1))
                     i2 = i2 + 3
                 Loop
 

@@ -72,25 +72,25 @@ Public Class Options
         Dim cInput As String
         Dim cByteVal As String
         Dim sOutput As String
-        Dim sInput2 As String = ""
+        Dim sDemangled As String = ""
         Dim sInput3 As String = ""
-        Dim a As Integer
-        Dim r As Integer
-        Dim a2 As Integer
-        Dim z As Integer
-        a = sInput.Length
-        r = (a Mod 2)
-        a2 = a \ 2
-        For z = a2 + r To 1 Step -1
-            If r = 0 Then
-                sInput2 += Mid$(sInput, z + a2, 1)
+        Dim sLen As Integer
+        Dim sOdd As Integer
+        Dim sHalf As Integer
+        Dim i As Integer
+        sLen = sInput.Length
+        sOdd = (sLen Mod 2)
+        sHalf = sLen \ 2
+        For i = sHalf + sOdd To 1 Step -1
+            If sOdd = 0 Then
+                sDemangled += Mid$(sInput, i + sHalf, 1)
             End If
-            sInput2 += Mid$(sInput, z, 1)
-            If r = 1 And z <> 1 Then
-                sInput2 += Mid$(sInput, z + a2, 1)
+            sDemangled += Mid$(sInput, i, 1)
+            If sOdd = 1 And i <> 1 Then
+                sDemangled += Mid$(sInput, i + sHalf, 1)
             End If
         Next
-        cInput = sInput2
+        cInput = sDemangled
         Do While Len(cInput) > 0
             cByteVal = Microsoft.VisualBasic.Left(cInput, 2)
             cInput = Microsoft.VisualBasic.Right(cInput, Len(cInput) - 2)
