@@ -749,7 +749,7 @@ Public Class Form1
                             Dim transparency As Integer = CInt(temp_values(11))
 
                             Dim tempColorScale As Color = Color.FromName(temp_values(4))
-                            Dim tempColor As Color = Color.FromArgb(CInt(transparency * tempColorScale.A / 100), CInt(tempColorScale.R), CInt(tempColorScale.G), CInt(tempColorScale.B))
+                            Dim tempColor As Color = Color.FromArgb(CInt(transparency * tempColorScale.A / 100), tempColorScale.R, tempColorScale.G, tempColorScale.B)
 
                             AddRectangle(temp_values(0), temp_values(1), final_x_value, temp_values(3), tempColor)
 
@@ -761,7 +761,6 @@ Public Class Form1
 
                     End If
 
-                    Dim temp_player_value As String = extracted_player_value
                     'Adjust text string so it fits horizontally
                     Dim font_size As Integer = CInt(temp_values(6))
                     Dim font_style As FontStyle
@@ -777,7 +776,7 @@ Public Class Form1
                     Dim stringHeight As Integer = CInt(temp_values(1)) + CInt(temp_values(10))
                     temp_values(0) = CDbl(temp_values(0)) + ((CDbl(temp_values(2)) - stringWidth) / 2)
 
-                    Dim temp_string As String = extracted_player_value & "," & temp_values(5) & "," & temp_values(6) & "," & temp_values(7) & "," & temp_values(8) & "," & temp_values(9) & "," & temp_values(0) & "," & CStr(stringHeight)
+                    Dim temp_string As String = extracted_player_value & "," & temp_values(5) & "," & temp_values(6) & "," & temp_values(7) & "," & temp_values(8) & "," & temp_values(9) & "," & temp_values(0) & "," & stringHeight
 
                     AddText(temp_string)
 
@@ -998,8 +997,7 @@ Public Class Form1
 
     Public Function ParseTime(ByVal time_in As String)
 
-        Dim nop() As String = Split(time_in, ">")
-        time_in = nop(1)
+        time_in = Split(time_in, ">")(1)
         Dim formatted_time() As String = Split(time_in, ":")
         Dim minutes As String = CInt(formatted_time(0) * 1440) + CInt(formatted_time(1) * 60) + CInt(formatted_time(2))
         If minutes = "0" Then
@@ -1041,7 +1039,7 @@ Public Class Form1
                         Dim pixelData As Color = temp_bitmap_before.GetPixel(x, y)
                         If Not pixelData.A = 0 Then
                             Dim newAlpha As Integer = CInt(opacity * pixelData.A / 100)
-                            Dim newColor As Color = Color.FromArgb(newAlpha, CInt(pixelData.R), CInt(pixelData.G), CInt(pixelData.B))
+                            Dim newColor As Color = Color.FromArgb(newAlpha, pixelData.R, pixelData.G, pixelData.B)
                             temp_bitmap_before.SetPixel(x, y, newColor)
                         End If
                     Next
@@ -1095,7 +1093,7 @@ Public Class Form1
         Dim y As Integer
 
         For y = y_size To 1 Step -1
-            graphics_object.DrawLine(pen1, CInt(x_pos), CInt(y_pos), CInt(x_pos + x_size - 1), CInt(y_pos))
+            graphics_object.DrawLine(pen1, x_pos, y_pos, x_pos + x_size - 1, y_pos)
             y_pos = y_pos + 1
         Next
 
@@ -1178,7 +1176,7 @@ Public Class Form1
         Dim Sig_display_temp As System.Drawing.Image = System.Drawing.Image.FromStream(fs2)
         fs2.Close()
 
-        image_size.Text = CStr(Sig_display_temp.Width) & " by " & CStr(Sig_display_temp.Height) & " pixels"
+        image_size.Text = Sig_display_temp.Width & " by " & Sig_display_temp.Height & " pixels"
         sig_display.Image = Sig_display_temp
 
         'load template details
@@ -1270,7 +1268,7 @@ Public Class Form1
 
         Select Case align_mode
             Case "c"
-                x_pos = x_pos - CDbl(stringWidth / 2)
+                x_pos = x_pos - stringWidth / 2
             Case "r"
                 x_pos = x_pos - stringWidth
         End Select
@@ -1402,8 +1400,7 @@ Public Class Form1
 
             If System.IO.File.Exists(application_path & "settings.txt") Then
                 Dim reader As New System.IO.StreamReader(application_path & "settings.txt")
-                Dim Layout As String = reader.ReadLine
-                Dim values() As String = Split(Layout, ",")
+                Dim values() As String = Split(reader.ReadLine, ",")
                 dialog.FileName = values(3)
                 dialog.DefaultExt = Strings.Right(values(11), 3)
                 reader.Close()
@@ -1479,8 +1476,7 @@ Public Class Form1
         'Check for what version we are running and patch accordingly
         If System.IO.File.Exists(application_path & "version.txt") Then
             Dim reader As New System.IO.StreamReader(application_path & "version.txt")
-            Dim Layout As String = reader.ReadLine
-            version = Trim(Layout)
+            version = Trim(reader.ReadLine)
             reader.Close()
         End If
         Dim formatted_version As String = version
@@ -1675,8 +1671,7 @@ LPF:
             'check for a settings file
             If System.IO.File.Exists(application_path & "settings.txt") Then
                 Dim reader As New System.IO.StreamReader(application_path & "settings.txt")
-                Dim Layout As String = reader.ReadLine
-                Dim values() As String = Split(Layout, ",")
+                Dim values() As String = Split(reader.ReadLine, ",")
                 template.Text = values(2)
                 pid.Text = values(0)
                 prefix.Text = values(1)
@@ -1759,7 +1754,7 @@ LPF:
         'Second-step: convert bytes to hex-values (represented as strings of course)
         sInput = ""
         For Each intByte In arrBuffer
-            sInput = sInput & Hex(CStr(intByte))
+            sInput = sInput & Hex(intByte)
         Next intByte
 
         'Third-step: mangle the string a little bit
@@ -1837,8 +1832,7 @@ LPF:
             OnWindowThread(Sub() status_text.Text = "Connecting...")
 
             Dim reader As New System.IO.StreamReader(application_path & "settings.txt")
-            Dim layout As String = reader.ReadLine
-            Dim actual_values As String() = Split(layout, ",")
+            Dim actual_values As String() = Split(reader.ReadLine, ",")
             reader.Close()
 
             Dim ftp_server As String = actual_values(5)
@@ -1890,9 +1884,9 @@ LPF:
                 result = result & "Copy Sig Path to Clipboard?" & vbLf & vbLf
                 result = result & "NB - This URL is static, if you've uploaded before your previous URL still works"
 
-                Dim choice As String = MsgBox(result, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "File " & ftp_filename & " Upload Complete")
+                Dim choice As MsgBoxResult = MsgBox(result, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "File " & ftp_filename & " Upload Complete")
 
-                If choice <> "6" Then
+                If choice <> MsgBoxResult.Yes Then
 
                     'Do Nothing
 
@@ -1968,8 +1962,7 @@ LPF:
 
             'populate stuff
             Dim reader As New System.IO.StreamReader(application_path & "settings.txt")
-            Dim Layout As String = reader.ReadLine
-            Dim values() As String = Split(Layout, ",")
+            Dim values() As String = Split(reader.ReadLine, ",")
             new_options.default_user.Text = values(0)
             new_options.default_prefix.Text = values(1)
             new_options.template.Text = values(2)

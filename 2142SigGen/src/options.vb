@@ -73,7 +73,6 @@ Public Class Options
         Dim cByteVal As String
         Dim sOutput As String
         Dim sDemangled As String = ""
-        Dim sInput3 As String = ""
         Dim sLen As Integer
         Dim sOdd As Integer
         Dim sHalf As Integer
